@@ -561,7 +561,7 @@ Partial Public Class Form1
             Try
                 IO.File.Copy(files(i), destination & TopOfPath(files(i)), True)
             Catch x As Exception
-                ShowError("Error copying " & files(i) & " to " & destination & TopOfPath(files(i)))
+                ShowError("Error copying " & files(i) & " to " & destination & TopOfPath(files(i)), "Error copying")
             End Try
         Next
     End Sub

@@ -345,7 +345,7 @@ Partial Public Class Form1
     Public Sub HelpMessage(ByVal [but] As MouseButtons, ByVal msg As String)
         ' Only a right click shows help, so the left click keeps its normal action on every
         ' control wired to this method.
-        If but = Windows.Forms.MouseButtons.Right Then help.b(msg)
+        If but = Windows.Forms.MouseButtons.Right Then help.Messagebox(msg)
     End Sub
     Private Sub ButtonSelectHomePage_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ButtonSelectHomePage.MouseDown
         HelpMessage(e.Button, "Select Home Page")
