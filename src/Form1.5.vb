@@ -146,11 +146,11 @@ Partial Public Class Form1
         Dim menu_bg_dim As Image
         ' Item sizes come from the menu background images. Each image is disposed at once so the
         ' file is not kept locked.
-        menu_bg_dim = Image.FromFile(templatePath & "\includes\bgmenu.gif")
+        menu_bg_dim = Image.FromFile(IO.Path.GetFullPath(templatePath & "\includes\bgmenu.gif"))
         menu_width = menu_bg_dim.PhysicalDimension.Width
         menu_height = menu_bg_dim.PhysicalDimension.Height
         menu_bg_dim.Dispose()
-        menu_bg_dim = Image.FromFile(templatePath & "\includes\bgsubmenu.gif")
+        menu_bg_dim = Image.FromFile(IO.Path.GetFullPath(templatePath & "\includes\bgsubmenu.gif"))
         submenu_width = menu_bg_dim.PhysicalDimension.Width
         submenu_height = menu_bg_dim.PhysicalDimension.Height
         menu_bg_dim.Dispose()
@@ -277,7 +277,7 @@ Partial Public Class Form1
             If s Is Nothing Then
                 Exit While
             End If
-            MenuConfigBox.AppendText(s & vbCr)
+            MenuConfigBox.AppendText(s & vbLf)
         End While
         reader.Close()
         ' baseReader was opened only when index.htm is absent and data1.dat exists, so it is
@@ -286,7 +286,7 @@ Partial Public Class Form1
             baseReader.Close()
         End If
 
-        ' Lines splits the text appended with vbCr back into one array entry per template line.
+        ' Lines splits the text appended with vbLf back into one array entry per template line.
         prototipe = MenuConfigBox.Lines
         MenuConfigBox.Clear()
         Dim end_link As Integer

@@ -52,6 +52,8 @@ Public Class ProgramFolder
         Do Until type Is Nothing
             Dim field As FieldInfo = type.GetField(name, flags)
             If field IsNot Nothing Then Return field.GetValue(target)
+            Dim prop As PropertyInfo = type.GetProperty(name, flags)
+            If prop IsNot Nothing Then Return prop.GetValue(target)
             type = type.BaseType
         Loop
         Return target.GetType().InvokeMember(name, flags Or BindingFlags.InvokeMethod, Nothing, target, args)
