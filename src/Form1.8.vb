@@ -205,13 +205,13 @@ Partial Public Class Form1
             If cbHTMLOnly.Checked Then
                 If Not FTPFileUpload(file_out, fTruncate & ".htm") Then Return False
                 'Add default file as well if necessary
-                If TruncateFileExtension(file_in) = TruncateFileExtension(tbHome.Text) Then
+                If BackToForwardSlash(TruncateFileExtension(file_in)) = BackToForwardSlash(TruncateFileExtension(tbHome.Text)) Then
                     If Not FTPFileUpload(file_out, "index.htm") Then Return False
                 End If
             Else
                 If Not FTPFileUpload(file_out, fTruncate & ".php") Then Return False
                 'Upload the default file if necessary
-                If TruncateFileExtension(file_in) = TruncateFileExtension(tbHome.Text) Then
+                If BackToForwardSlash(TruncateFileExtension(file_in)) = BackToForwardSlash(TruncateFileExtension(tbHome.Text)) Then
                     If Not FTPFileUpload(file_out, "index.php") Then Return False
                 End If
             End If

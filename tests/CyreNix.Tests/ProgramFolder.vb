@@ -12,6 +12,7 @@ Public Class ProgramFolder
     Public Shared ReadOnly Root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", ".."))
     Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "cyrenix-test-" & Guid.NewGuid().ToString("N"))
     Public ReadOnly Messages As New List(Of String)
+    Public ReadOnly Captions As New List(Of String)
     ''' <summary>The button clicked in a message box that asks a question.</summary>
     Public Answer As String = "Yes"
     ''' <summary>The file typed into the next file dialog before Open is clicked.</summary>
@@ -28,7 +29,11 @@ Public Class ProgramFolder
             IO.File.Copy(file, Path.Combine(Folder, name))
         Next
         Environment.SetEnvironmentVariable("SystemRoot", Folder)
-        Environment.SetEnvironmentVariable("PATH", Path.Combine(Root, "stubs", "bin") & ":" & Environment.GetEnvironmentVariable("PATH"))
+        ' A web page the program opens is written to opened.txt instead.
+        Dim bin As String = Directory.CreateDirectory(Path.Combine(Folder, "bin")).FullName
+        File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" >> """ & Path.Combine(Folder, "opened.txt") & """" & vbLf)
+        Process.Start("chmod", "+x " & Path.Combine(bin, "xdg-open")).WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", bin & ":" & Path.Combine(Root, "stubs", "bin") & ":" & Environment.GetEnvironmentVariable("PATH"))
         Directory.SetCurrentDirectory(Folder)
         Form1.template_change = -1
         closer.Start()
@@ -39,6 +44,16 @@ Public Class ProgramFolder
         Form.Show()
         Application.DoEvents()
         Return Form
+    End Function
+
+    ''' <summary>The web pages the program asked to open, waiting a while for the first.</summary>
+    Public Function Opened() As String()
+        Dim list As String = Path.Combine(Folder, "opened.txt")
+        For attempt As Integer = 1 To 50
+            If File.Exists(list) Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Return File.ReadAllLines(list)
     End Function
 
     ''' <summary>A private member of the form, read or called by name.</summary>
@@ -63,6 +78,7 @@ Public Class ProgramFolder
         For Each open As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form))
             If open.GetType().Name = "MessageBoxForm" Then
                 Messages.Add(CStr(open.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(open)))
+                Captions.Add(open.Text)
                 Dim buttons = open.Controls.OfType(Of Button)()
                 Dim chosen = If(buttons.FirstOrDefault(Function(b) b.Text = Answer), buttons.First())
                 chosen.PerformClick()

@@ -84,4 +84,14 @@ Public Class StartTests
             Assert.False(File.Exists(Path.Combine(input, "zzxxzzxx.tmp")))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AboutLinksOpenTheirWebPages()
+        Using program As New ProgramFolder()
+            Dim form As Form1 = program.Start()
+            form.TabControl1.SelectedTab = form.TabAbout
+            GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form.LinkLabel1, {New LinkLabelLinkClickedEventArgs(form.LinkLabel1.Links(0))})
+            Assert.Equal({"http://samplebrand.example"}, program.Opened())
+        End Using
+    End Sub
 End Class
