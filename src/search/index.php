@@ -10,11 +10,16 @@
 <?php
 // index.dat holds one page URL a line (line n is page n); data.dat holds a line a keyword:
 // KEYWORD count page count page ...
+function search_lines($name) {
+    $lines = file(dirname(__FILE__) . '/' . $name, FILE_IGNORE_NEW_LINES);
+    if ($lines) $lines[0] = preg_replace('/^\xEF\xBB\xBF/', '', $lines[0]);
+    return $lines ? $lines : array();
+}
 if (isset($_GET['q']) && trim($_GET['q']) != '') {
     $words = preg_split('/\s+/', strtoupper(trim($_GET['q'])));
-    $pages = file(dirname(__FILE__) . '/index.dat', FILE_IGNORE_NEW_LINES);
+    $pages = search_lines('index.dat');
     $hits = array();
-    foreach (file(dirname(__FILE__) . '/data.dat', FILE_IGNORE_NEW_LINES) as $line) {
+    foreach (search_lines('data.dat') as $line) {
         $fields = explode(' ', $line);
         if (!in_array($fields[0], $words)) continue;
         for ($i = 1; $i + 1 < count($fields); $i += 2) {
