@@ -335,12 +335,12 @@ Partial Class TemplateEditor
         End If
 
         'get image sizes
-        Dim i As System.Drawing.Image = System.Drawing.Image.FromFile(templateTempPath & "\includes\bgmenu.gif")
+        Dim i As System.Drawing.Image = System.Drawing.Image.FromFile(IO.Path.GetFullPath(templateTempPath & "\includes\bgmenu.gif"))
         left_unstretched_bgmenu_width = i.PhysicalDimension.Width
         left_unstretched_bgmenu_height = i.PhysicalDimension.Height
         i.Dispose()
 
-        i = System.Drawing.Image.FromFile(templateTempPath & "\includes\bgsubmenu.gif")
+        i = System.Drawing.Image.FromFile(IO.Path.GetFullPath(templateTempPath & "\includes\bgsubmenu.gif"))
         left_unstretched_bgsubmenu_width = i.PhysicalDimension.Width
         left_unstretched_bgsubmenu_height = i.PhysicalDimension.Height
         i.Dispose()
@@ -612,7 +612,7 @@ Partial Class TemplateEditor
         ' Image.FromFile keeps the file open until the image is disposed. That is why
         ' ReleaseAllResources must run before the temp folder is deleted on the next template
         ' change.
-        i = System.Drawing.Image.FromFile(Me.PictureBox1.Text)
+        i = System.Drawing.Image.FromFile(IO.Path.GetFullPath(Me.PictureBox1.Text))
         Me.PictureBox1.Width = i.Width
         Me.PictureBox1.Height = i.Height
         ' Centres the picture on x=136 in its group box. Example: a 100 px wide image gets Left =
@@ -620,19 +620,19 @@ Partial Class TemplateEditor
         Me.PictureBox1.Left = 136 - System.Math.Floor(i.Width / 2)
         Me.PictureBox1.Image = i
         Me.PictureBox2.Text = templateTempPath & "\includes\bgmenu2.gif"
-        i = System.Drawing.Image.FromFile(Me.PictureBox2.Text)
+        i = System.Drawing.Image.FromFile(IO.Path.GetFullPath(Me.PictureBox2.Text))
         Me.PictureBox2.Width = i.Width
         Me.PictureBox2.Height = i.Height
         Me.PictureBox2.Left = 136 - System.Math.Floor(i.Width / 2)
         Me.PictureBox2.Image = i
         Me.PictureBox3.Text = templateTempPath & "\includes\bgsubmenu.gif"
-        i = System.Drawing.Image.FromFile(Me.PictureBox3.Text)
+        i = System.Drawing.Image.FromFile(IO.Path.GetFullPath(Me.PictureBox3.Text))
         Me.PictureBox3.Width = i.Width
         Me.PictureBox3.Height = i.Height
         Me.PictureBox3.Left = 136 - System.Math.Floor(i.Width / 2)
         Me.PictureBox3.Image = i
         Me.PictureBox4.Text = templateTempPath & "\includes\bgsubmenu2.gif"
-        i = System.Drawing.Image.FromFile(Me.PictureBox4.Text)
+        i = System.Drawing.Image.FromFile(IO.Path.GetFullPath(Me.PictureBox4.Text))
         Me.PictureBox4.Width = i.Width
         Me.PictureBox4.Height = i.Height
         Me.PictureBox4.Left = 136 - System.Math.Floor(i.Width / 2)
@@ -683,7 +683,7 @@ Partial Class TemplateEditor
             Me.ComboBox7.SelectedIndex = 0
             Me.PictureBox5.Text = templateTempPath & "\includes\" & Me.ComboBox7.Text
             Try
-                i = System.Drawing.Image.FromFile(Me.PictureBox5.Text)
+                i = System.Drawing.Image.FromFile(IO.Path.GetFullPath(Me.PictureBox5.Text))
             Catch ex As Exception
                 Form1.ShowError("The image " & templateTempPath & "\includes\" & Me.ComboBox7.Text & " is missing or corrupted. Cannot load file.", "Image missing or corrupted")
                 Exit Sub
@@ -765,7 +765,7 @@ Partial Class TemplateEditor
                     Exit Sub
                 End If
                 Try
-                    i = System.Drawing.Image.FromFile(Me.OpenFileDialog1.FileName)
+                    i = System.Drawing.Image.FromFile(IO.Path.GetFullPath(Me.OpenFileDialog1.FileName))
                 Catch ex As Exception
                     Form1.ShowError("Image corrupted. Cannot load file.", "Image corrupted")
                     pb.Text = pb.Text
@@ -786,13 +786,13 @@ Partial Class TemplateEditor
                     If extension <> Form1.FileExtension(Me.OpenFileDialog1.FileName).ToLower Then
                         MessageBox.Show("The selected image is not the same type of image as the original. The new image will be converted to the same type, but this may cause a loss in image quality. It is recommended that you rather use a graphic editor program to do image conversions.", "Image conversion", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, MessageBoxOptions.DefaultDesktopOnly)
                         If extension = "jpg" Or extension = "jpe" Or extension = "jpeg" Then
-                            pb.Image.Save(pb.Text, System.Drawing.Imaging.ImageFormat.Jpeg)
+                            pb.Image.Save(IO.Path.GetFullPath(pb.Text), System.Drawing.Imaging.ImageFormat.Jpeg)
                         ElseIf extension = "gif" Then
-                            pb.Image.Save(pb.Text, System.Drawing.Imaging.ImageFormat.Gif)
+                            pb.Image.Save(IO.Path.GetFullPath(pb.Text), System.Drawing.Imaging.ImageFormat.Gif)
                         ElseIf extension = "bmp" Then
-                            pb.Image.Save(pb.Text, System.Drawing.Imaging.ImageFormat.Bmp)
+                            pb.Image.Save(IO.Path.GetFullPath(pb.Text), System.Drawing.Imaging.ImageFormat.Bmp)
                         ElseIf extension = "png" Then
-                            pb.Image.Save(pb.Text, System.Drawing.Imaging.ImageFormat.Png)
+                            pb.Image.Save(IO.Path.GetFullPath(pb.Text), System.Drawing.Imaging.ImageFormat.Png)
                         End If
                     Else
                         ' No overwrite flag is needed here because the target was deleted just
@@ -985,7 +985,7 @@ Partial Class TemplateEditor
 
         Dim I As System.Drawing.Image
         Try
-            I = System.Drawing.Image.FromFile(Me.PictureBox5.Text)
+            I = System.Drawing.Image.FromFile(IO.Path.GetFullPath(Me.PictureBox5.Text))
         Catch ex As Exception
             Form1.ShowError("The image " & templateTempPath & "\includes\" & Me.ComboBox7.Text & " is missing or corrupted. Cannot load file.", "Image missing or corrupted")
             ignore_events = False

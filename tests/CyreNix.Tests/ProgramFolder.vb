@@ -15,7 +15,7 @@ Public Class ProgramFolder
     Public ReadOnly Captions As New List(Of String)
     ''' <summary>The button clicked in a message box that asks a question.</summary>
     Public Answer As String = "Yes"
-    ''' <summary>The file typed into the next file dialog before Open is clicked.</summary>
+    ''' <summary>The file typed into the next file dialog (or the folder chosen in the next folder dialog).</summary>
     Public ChooseFile As String
     Public Form As Form1
     Private WithEvents closer As New Timer With {.Interval = 100}
@@ -29,10 +29,11 @@ Public Class ProgramFolder
             IO.File.Copy(file, Path.Combine(Folder, name))
         Next
         Environment.SetEnvironmentVariable("SystemRoot", Folder)
-        ' A web page the program opens is written to opened.txt instead.
+        ' Web pages and files the program opens are written to opened.txt instead.
         Dim bin As String = Directory.CreateDirectory(Path.Combine(Folder, "bin")).FullName
         File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" >> """ & Path.Combine(Folder, "opened.txt") & """" & vbLf)
         Process.Start("chmod", "+x " & Path.Combine(bin, "xdg-open")).WaitForExit()
+        Environment.SetEnvironmentVariable("VISUAL", Path.Combine(bin, "xdg-open"))
         Environment.SetEnvironmentVariable("PATH", bin & ":" & Path.Combine(Root, "stubs", "bin") & ":" & Environment.GetEnvironmentVariable("PATH"))
         Directory.SetCurrentDirectory(Folder)
         Form1.template_change = -1
@@ -80,13 +81,19 @@ Public Class ProgramFolder
                 Messages.Add(CStr(open.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(open)))
                 Captions.Add(open.Text)
                 Dim buttons = open.Controls.OfType(Of Button)()
-                Dim chosen = If(buttons.FirstOrDefault(Function(b) b.Text = Answer), buttons.First())
+                Dim chosen = If(buttons.FirstOrDefault(Function(b) b.Text = Answer), If(buttons.FirstOrDefault(Function(b) b.Text = "OK"), buttons.First()))
                 chosen.PerformClick()
             ElseIf open.GetType().Name = "DialogForm" AndAlso ChooseFile IsNot Nothing Then
                 Dim dialog As Object = Member(open, "owner")
-                CType(Member(dialog, "fileNameComboBox"), ComboBox).Text = ChooseFile
-                ChooseFile = Nothing
-                CType(Member(dialog, "openSaveButton"), Button).PerformClick()
+                If TypeOf dialog Is FolderBrowserDialog Then
+                    CType(dialog, FolderBrowserDialog).SelectedPath = ChooseFile
+                    ChooseFile = Nothing
+                    CType(Member(dialog, "okButton"), Button).PerformClick()
+                Else
+                    CType(Member(dialog, "fileNameComboBox"), ComboBox).Text = ChooseFile
+                    ChooseFile = Nothing
+                    CType(Member(dialog, "openSaveButton"), Button).PerformClick()
+                End If
             End If
         Next
     End Sub
