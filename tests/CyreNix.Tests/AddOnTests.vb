@@ -41,7 +41,7 @@ Public Class AddOnTests
             server.Configure(form)
             Unlock(form.cbSearchEngine)
             PreviewTests.Generate(form, Path.Combine(PreviewTests.MakeInput(program), "1.Home.doc"))
-            Assert.Equal("All done", CType(program.Private_("Label1"), Label).Text)
+            Assert.Equal("All done", program.Status)
             Dim pages() As String = File.ReadAllLines(server.Remote("site", "search", "index.dat"))
             Assert.Contains("http://localhost/site/2.Products.php", pages)
             Assert.Contains("http://localhost/site/2.Products/Salmon.php", pages)
@@ -64,7 +64,7 @@ Public Class AddOnTests
             form.butSetupWebStats.Enabled = True
             form.TabControl1.SelectedTab = form.TabExtras
             form.butSetupWebStats.PerformClick()
-            Assert.Equal("Webstats succesfully setup on server", CType(program.Private_("Label1"), Label).Text)
+            Assert.Equal("Webstats succesfully setup on server", program.Status)
             Assert.True(File.Exists(server.Remote("site", "webstats", "mark_page.php")))
             Assert.Equal("-rw-rw-rw-", server.ListedMode("site/webstats/var", "access.php"))
             Assert.Equal("-rw-rw-rw-", server.ListedMode("site/webstats/var", ".htalock"))

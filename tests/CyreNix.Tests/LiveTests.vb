@@ -10,7 +10,7 @@ Public Class LiveTests
             server.Configure(form)
             Dim input As String = PreviewTests.MakeInput(program)
             PreviewTests.Generate(form, Path.Combine(input, "1.Home.doc"))
-            Assert.Equal("All done", CType(program.Private_("Label1"), Label).Text)
+            Assert.Equal("All done", program.Status)
 
             Dim home As String = File.ReadAllText(server.Remote("site", "1.Home.php"))
             Assert.Contains("<p>Welcome to our shop</p>", home)
@@ -32,7 +32,7 @@ Public Class LiveTests
             File.Delete(server.Remote("site", "2.Products.php"))
             File.SetLastWriteTime(Path.Combine(input, "1.Home.doc"), Date.Now.AddMinutes(1))
             form.butGo.PerformClick()
-            Assert.Equal("All done", CType(program.Private_("Label1"), Label).Text)
+            Assert.Equal("All done", program.Status)
             Assert.True(File.Exists(server.Remote("site", "1.Home.php")))
             Assert.False(File.Exists(server.Remote("site", "2.Products.php")))
 
@@ -75,7 +75,7 @@ Public Class LiveTests
             server.Configure(form)
             form.tbFTPPassword.Text = "wrong"
             PreviewTests.Generate(form, Path.Combine(PreviewTests.MakeInput(program), "1.Home.doc"))
-            Assert.Equal("Can't connect to server... Are you sure your internet connection is open?", CType(program.Private_("Label1"), Label).Text)
+            Assert.Equal("Can't connect to server... Are you sure your internet connection is open?", program.Status)
             Assert.Empty(Directory.GetFileSystemEntries(server.Remote("site")))
         End Using
     End Sub

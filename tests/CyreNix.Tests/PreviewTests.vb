@@ -34,7 +34,7 @@ Public Class PreviewTests
             form.tbCName.Text = "Fish Shop"
             Dim input As String = MakeInput(program)
             Generate(form, Path.Combine(input, "1.Home.doc"))
-            Assert.Equal("All done", CType(program.Private_("Label1"), Label).Text)
+            Assert.Equal("All done", program.Status)
 
             Dim home As String = File.ReadAllText(Path.Combine(Output, "1.Home.htm"))
             Assert.Contains("<title>Fish Shop</title>", home)
@@ -104,7 +104,7 @@ Public Class PreviewTests
             Dim template As String = Path.Combine(program.Folder, "templates", "Basic", "index.htm")
             File.WriteAllLines(template, File.ReadAllLines(template).Where(Function(line) line <> marker))
             Generate(form, Path.Combine(MakeInput(program), "1.Home.doc"))
-            Assert.Equal(message, CType(program.Private_("Label1"), Label).Text)
+            Assert.Equal(message, program.Status)
         End Using
     End Sub
 
@@ -115,7 +115,7 @@ Public Class PreviewTests
             Dim settings As String = Path.Combine(program.Folder, "templates", "Basic", "menu.cfg")
             File.WriteAllLines(settings, File.ReadAllLines(settings).Where(Function(line) Not line.StartsWith("subfont=")))
             Generate(form, Path.Combine(MakeInput(program), "1.Home.doc"))
-            Assert.Equal("Template corrupt! Menu variables missing...", CType(program.Private_("Label1"), Label).Text)
+            Assert.Equal("Template corrupt! Menu variables missing...", program.Status)
         End Using
     End Sub
 End Class

@@ -57,6 +57,13 @@ Public Class ProgramFolder
         Return File.ReadAllLines(list)
     End Function
 
+    ''' <summary>The status line under the home page box.</summary>
+    Public ReadOnly Property Status() As String
+        Get
+            Return CType(Private_("Label1"), Label).Text
+        End Get
+    End Property
+
     ''' <summary>A private member of the form, read or called by name.</summary>
     Public Function Private_(ByVal name As String, ParamArray args() As Object) As Object
         Return Member(Form, name, args)
