@@ -21,12 +21,11 @@ Public Class ProgramFolder
     Private WithEvents closer As New Timer With {.Interval = 100}
 
     Public Sub New()
+        ' What the build ships into the program folder; what a start there wrote is left behind.
         Dim build As String = Path.Combine(Root, "src", "bin", "Debug", "net48")
-        For Each file As String In Directory.GetFiles(build, "*", SearchOption.AllDirectories)
-            Dim name As String = file.Substring(build.Length + 1)
-            If name.StartsWith("templates") OrElse name = Path.Combine("volumes", "templates") OrElse name.StartsWith("webstats" & Path.DirectorySeparatorChar) Then Continue For
+        For Each name As String In {"includes/blank.gif", "includes/browser.js", "search/index.htm", "search/index.php", "volumes/templates.zip", "unzip.exe", "webstats.zip", "updates.txt"}
             Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(Folder, name)))
-            IO.File.Copy(file, Path.Combine(Folder, name))
+            File.Copy(Path.Combine(build, name), Path.Combine(Folder, name))
         Next
         Environment.SetEnvironmentVariable("SystemRoot", Folder)
         ' Web pages and files the program opens are written to opened.txt instead.
