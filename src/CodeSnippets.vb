@@ -4,8 +4,8 @@
 ''' </summary>
 Public Class CodeSnippets
     Private newLine As String
-    Private names() As String = {}
-    Private codes() As String = {}
+    Private names() As String
+    Private codes() As String
 
     Public Sub Init(ByVal newLine As String)
         Me.newLine = newLine
