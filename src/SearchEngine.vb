@@ -297,7 +297,7 @@ Public Class SearchEngine
 							ActuCha = GetNextChar()
 							If UCase(ActuCha) = "Y" Then
 								' bekijk de rest van de file tot body end ontmoet
-								Do While Not ActuCha = ">"
+								Do While Not ActuCha = ">" And Not ActuCha = ""
 									ActuCha = GetNextChar()
 								Loop
 								GoTo Loop1
@@ -322,7 +322,7 @@ Loop0:
 			getword()
 		Loop
 
-		' Keeps a free slot at amount, which Insert reads and writes.
+		' Keeps a free slot at amount, which Insert writes.
 		If amount > UBound(Save_List) Then
 			ReDim Preserve Save_List(amount + 500)
 			Console.WriteLine(amount)
@@ -362,7 +362,7 @@ Loop1:
 
 	Private Sub Insert()
 		Dim i As Integer
-		For i = 0 To amount
+		For i = 0 To amount - 1
 			' Words are stored in upper case, so counting ignores case.
 			If Save_List(i).Woord = UCase(word) Then
 				Save_List(i).Occurence += 1
@@ -390,10 +390,12 @@ Loop1:
 			Exit Sub
 		End If
 
-		Do Until char.IsWhiteSpace(char1) = True
+		' GetNextChar gives "" at the end of the file, which reads as the Nothing char and ends
+		' both loops.
+		Do Until char.IsWhiteSpace(char1) = True Or char1 = Nothing
 			If char1 = "<" Then
 				char1 = GetNextChar()
-				Do Until char1 = ">"
+				Do Until char1 = ">" Or char1 = Nothing
 					char1 = GetNextChar()
 				Loop
 				getword()

@@ -108,6 +108,34 @@ Public Class SearchEngineTests
     End Sub
 
     <Fact>
+    Public Sub AWordOfASecondPageIsKeptWhereTheFirstPageLeftTheSameWord()
+        Dim folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
+        Dim engine As SearchEngine = IndexOf(folder)
+        File.WriteAllText(Path.Combine(folder, "first.htm"), "<body> alpha beta </body>")
+        File.WriteAllText(Path.Combine(folder, "second.htm"), "<body> gamma beta </body>")
+        engine.DoHtmlFile(Path.Combine(folder, "first.htm"), "first")
+        engine.DoHtmlFile(Path.Combine(folder, "second.htm"), "second")
+        engine.WriteToDisk(folder)
+        Assert.Contains("BETA 1 0 1 1", File.ReadAllLines(Path.Combine(folder, "data.dat")))
+        Directory.Delete(folder, True)
+    End Sub
+
+    <Theory>
+    <InlineData("<body> fish and chips", "CHIPS 1 0")>
+    <InlineData("<body> fish <b", "FISH 1 0")>
+    <InlineData("<html><body", Nothing)>
+    Public Sub APageIsReadToItsEndWhereverItStops(ByVal page As String, ByVal keyword As String)
+        Dim folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
+        Dim engine As SearchEngine = IndexOf(folder)
+        File.WriteAllText(Path.Combine(folder, "page.htm"), page)
+        Assert.True(Threading.Tasks.Task.Run(Sub() engine.DoHtmlFile(Path.Combine(folder, "page.htm"), "page")).Wait(5000))
+        engine.WriteToDisk(folder)
+        Dim data() As String = File.ReadAllLines(Path.Combine(folder, "data.dat"))
+        If keyword Is Nothing Then Assert.Empty(data) Else Assert.Contains(keyword, data)
+        Directory.Delete(folder, True)
+    End Sub
+
+    <Fact>
     Public Sub RemovingAFileMovesTheLastFileIntoItsPlace()
         Dim folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
         Dim engine As SearchEngine = IndexOf(folder)
