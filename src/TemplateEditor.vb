@@ -421,7 +421,7 @@ Partial Class TemplateEditor
             pos = input_line.IndexOf("=""#")
             While pos <> -1
                 pos += 2
-                html_color = input_line.Substring(pos, 7)
+                html_color = input_line.Substring(pos, Math.Min(7, input_line.Length - pos))
                 If isHtmlColor(html_color) Then
                     sindex += 1
                     ' Replacements are paired with ComboBox6 entries purely by position: the n-th
@@ -476,7 +476,7 @@ Partial Class TemplateEditor
             If fileVar(input_line, "<!-- CyreNix 2e Horizontal Menu start -->") Then
                 ' Everything from the start marker through the end marker is dropped and replaced
                 ' by one empty line.
-                While Not fileVar(input_line, "<!-- CyreNix 2e Horizontal Menu end -->")
+                While input_line IsNot Nothing AndAlso Not fileVar(input_line, "<!-- CyreNix 2e Horizontal Menu end -->")
                     input_line = sr.ReadLine
                 End While
                 input_line = ""
@@ -652,7 +652,7 @@ Partial Class TemplateEditor
             'Handle colors
             pos = input_line.IndexOf("=""#")
             While pos <> -1
-                color = input_line.Substring(pos + 2, 7)
+                color = input_line.Substring(pos + 2, Math.Min(7, input_line.Length - pos - 2))
                 ' Every occurrence is added, duplicates included, in order of appearance. The list
                 ' index is the occurrence number that GenerateTemplatePreviewFiles and
                 ' SaveTemplate use to put colours back.
@@ -667,6 +667,7 @@ Partial Class TemplateEditor
                 ' with %20 turned back into spaces. Duplicates are kept.
                 pos += 9
                 pos2 = input_line.IndexOf("""", pos)
+                If pos2 = -1 Then Exit While
                 img = input_line.Substring(pos, pos2 - pos)
                 img = img.Replace("%20", " ")
                 If isValidImage(img) Then Me.ComboBox7.Items.Add(img)
@@ -691,7 +692,9 @@ Partial Class TemplateEditor
             Me.PictureBox5.Width = i.Width
             Me.PictureBox5.Height = i.Height
             Me.PictureBox5.Image = i
-
+        Else
+            ' The image of the previous template was disposed by ReleaseAllResources.
+            Me.PictureBox5.Image = Nothing
         End If
     End Sub
 
@@ -896,7 +899,7 @@ Partial Class TemplateEditor
             pos = template_file(template_file_index).IndexOf("=""#")
             While pos <> -1
                 pos += 2
-                html_color = template_file(template_file_index).Substring(pos, 7)
+                html_color = template_file(template_file_index).Substring(pos, Math.Min(7, template_file(template_file_index).Length - pos))
                 If isHtmlColor(html_color) Then
                     sindex += 1
                     ' Same positional pairing as in the preview: the n-th valid colour in

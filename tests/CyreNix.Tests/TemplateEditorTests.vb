@@ -94,14 +94,35 @@ Public Class TemplateEditorTests
     End Sub
 
     <Fact>
+    Public Sub AShortColourAndASingleQuotedImageAtALineEndAreLeftAsTheyAre()
+        Using program As New ProgramFolder()
+            program.Start().Close()
+            Dim page As String = Template(program, "Basic", "index.htm")
+            File.WriteAllText(page, File.ReadAllText(page).Replace("</table>", "</table><hr color=""#fff"">" & vbLf & "<img src='includes/header.gif'>"))
+            Dim editor As TemplateEditor = OpenEditor(program)
+            Assert.Equal({"#FFFFFF", "#336699", "#FFFFFF", "#FFFFFF"}, editor.ComboBox6.Items.Cast(Of String)())
+            Assert.Equal({"header.gif"}, editor.ComboBox7.Items.Cast(Of String)())
+            Assert.Contains("<hr color=""#fff"">", File.ReadAllText(Path.Combine(Preview, "index.htm")))
+            program.Answer = "OK"
+            editor.MenuItem2.PerformClick()
+            Assert.Equal("Template saved", program.Captions.Last())
+            Assert.Contains("</table><hr color=""#fff"">", File.ReadAllText(page))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SwitchingTemplateInTheEditorMovesTheMainWindowToIt()
         Using program As New ProgramFolder()
             program.Start().Close()
             My.Computer.FileSystem.CopyDirectory(Template(program, "Basic"), Template(program, "Copy"))
             File.WriteAllText(Template(program, "Copy", "menu.cfg"), File.ReadAllText(Template(program, "Copy", "menu.cfg")).Replace("x=10", "x=33"))
+            ' The copy's page shows no image of its own.
+            File.WriteAllText(Template(program, "Copy", "index.htm"), File.ReadAllText(Template(program, "Copy", "index.htm")).Replace(" background=""includes/header.gif""", ""))
             Dim editor As TemplateEditor = OpenEditor(program)
             editor.ComboBox8.SelectedIndex = 1
             Assert.Equal("33", editor.TextBox1.Text)
+            Assert.Empty(editor.ComboBox7.Items)
+            editor.PictureBox5.DrawToBitmap(New Bitmap(10, 10), New Rectangle(0, 0, 10, 10))
             program.Form.Refresh()
             Application.DoEvents()
             Assert.Equal("Copy", program.Form.cbTemplates.Text)
