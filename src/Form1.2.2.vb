@@ -26,6 +26,7 @@ Partial Public Class Form1
         Dim retc As Boolean
         Dim complete As Boolean
         Dim restoreToWorkDir As Object
+        Dim failures As Integer = 0
 
         ' A file is skipped when Earlier reports False for its recorded upload date against its
         ' last write time. A skipped file counts as success.
@@ -48,8 +49,8 @@ Partial Public Class Form1
 
         'Store current work dir
         restoreToWorkDir = ftp.WorkDir
-' Every failed upload jumps back here. The loop only ends on success, or when the user declines to
-' retry.
+' Every failed upload jumps back here. The loop ends on success, on the third failed upload, or when
+' the user declines to retry the connection.
 FTPFileUploadBegin:
         If ftp.IsConnected = False Then
             ftp.Disconnect()
@@ -117,7 +118,13 @@ Retry1:
             Return True
         End If
 
-        'if failure, reconnect and retry
+        'if failure, reconnect and retry, unless this was the third failed upload
+        failures += 1
+        If failures = 3 Then
+            Label1.ForeColor = Color.Red
+            LabelWrite("Can't upload " & destination & "... The process was aborted")
+            Return False
+        End If
         LabelWrite("Server connection interrupted, retry in 3 seconds")
         System.Threading.Thread.Sleep(1000)
         LabelWrite("Server connection interrupted, retry in 2 seconds")
@@ -125,7 +132,7 @@ Retry1:
         LabelWrite("Server connection interrupted, retry in 1 second")
         System.Threading.Thread.Sleep(1000)
         LabelWrite("Retry...")
-        ' The whole upload is restarted from the label with no retry limit.
+        ' The whole upload is restarted from the label.
         ftp.Disconnect()
         GoTo FTPFileUploadBegin
     End Function

@@ -220,6 +220,7 @@ Partial Public Class Form1
             updateRecords.SaveFile()
         End If
 
+        Return True
     End Function
 
     'Do a Word Document
@@ -285,9 +286,10 @@ Partial Public Class Form1
         If cbSearchEngine.Checked And Not test_mode Then SearchEngine.DoHtmlFile(file_new, tbURL.Text & BackToForwardSlash(rel_path) & "/" & TruncateFileExtension(TopOfPath(file_path)) & ".php")
 
         'Clean and upload file
-        DoWebFile(file_new, rel_path)
+        Dim uploaded As Boolean = DoWebFile(file_new, rel_path)
 
         File.Delete(file_new)
+        If Not uploaded Then Return False
 
         If Not test_mode Then
             updateRecords.AddUpdateFile(File.GetLastWriteTime(file_path), WebRelativeTopOfPath(file_path))
@@ -303,7 +305,7 @@ Partial Public Class Form1
         If cbSearchEngine.Checked And Not test_mode Then SearchEngine.DoHtmlFile(file_path, tbURL.Text & BackToForwardSlash(rel_path) & "/" & TruncateFileExtension(TopOfPath(file_path)) & ".php")
 
         'Clean and upload file
-        DoWebFile(file_path, rel_path)
+        If Not DoWebFile(file_path, rel_path) Then Return False
 
         Return True
     End Function
@@ -313,7 +315,7 @@ Partial Public Class Form1
         'File search engine on first pass
         If cbSearchEngine.Checked And Not test_mode Then SearchEngine.DoHtmlFile(file_path, tbURL.Text & BackToForwardSlash(rel_path) & "/" & TopOfPath(file_path))
         'Clean and upload file
-        DoWebFile(file_path, rel_path)
+        If Not DoWebFile(file_path, rel_path) Then Return False
 
         Return True
     End Function

@@ -101,7 +101,7 @@ Partial Public Class Form1
         'Generate main website
         LabelWrite("Generating main website files...")
         ' Generation starts at the root of the input folder, and a False result aborts the run.
-        If Not DoDir("") Then Exit Sub
+        If Not DoDir("") Then ftp.Disconnect() : buf_WordApp.Application.Quit(buf_missing, buf_missing, buf_missing) : Exit Sub
 
         'Upload template
         LabelWrite("Uploading template files...")
@@ -121,6 +121,8 @@ Partial Public Class Form1
             If Not (FTPUploadDir(programPath & "\includes") And FTPUploadDir(templatePath & "\includes")) Then
                 Label1.ForeColor = Color.Red
                 LabelWrite("Can't upload files... Are you sure your internet connection is open?")
+                ftp.Disconnect()
+                buf_WordApp.Application.Quit(buf_missing, buf_missing, buf_missing)
                 Exit Sub
             End If
             ' Goes back to the site folder so the search folder below is created beside includes,
@@ -130,7 +132,7 @@ Partial Public Class Form1
 
         'Create sitemap
         If cbSitemap.Checked Then
-            If Not DoSitemap() Then Exit Sub
+            If Not DoSitemap() Then ftp.Disconnect() : buf_WordApp.Application.Quit(buf_missing, buf_missing, buf_missing) : Exit Sub
         End If
 
         'Create Search Engine
@@ -154,6 +156,8 @@ Partial Public Class Form1
                 If Not FTPUploadDir(IO.Path.GetTempPath.TrimEnd("\") & "\cyrenix\search") Then
                     Label1.ForeColor = Color.Red
                     LabelWrite("Can't upload files... Are you sure your internet connection is open?")
+                    ftp.Disconnect()
+                    buf_WordApp.Application.Quit(buf_missing, buf_missing, buf_missing)
                     Exit Sub
                 End If
                 Call DoPHPFile(programPath & "\search\index.php", "\search\index.php")

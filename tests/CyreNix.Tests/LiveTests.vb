@@ -69,6 +69,27 @@ Public Class LiveTests
     End Sub
 
     <Fact>
+    Public Sub APageTheServerRefusesStopsTheRunAndIsSentAgainNextTime()
+        Using program As New ProgramFolder(), server As New FtpServer()
+            Dim form As Form1 = program.Start()
+            server.Configure(form)
+            ' A folder of the page's name makes the server refuse the page, while logins succeed.
+            Directory.CreateDirectory(server.Remote("site", "1.Home.php"))
+            Dim input As String = PreviewTests.MakeInput(program)
+            PreviewTests.Generate(form, Path.Combine(input, "1.Home.doc"))
+            Assert.Equal("Can't upload 1.Home.php... The process was aborted", program.Status)
+            Assert.False(CType(program.Private_("ftp"), FtpConnection).IsConnected)
+            Assert.DoesNotContain("1.Home.doc", File.ReadAllText(Path.Combine(program.Folder, "updateRecords.dat")))
+            Assert.False(File.Exists(server.Remote("site", "Contact.php")))
+
+            Directory.Delete(server.Remote("site", "1.Home.php"))
+            form.butGo.PerformClick()
+            Assert.Equal("All done", program.Status)
+            Assert.Contains("<p>Welcome to our shop</p>", File.ReadAllText(server.Remote("site", "1.Home.php")))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AWrongPasswordStopsGenerating()
         Using program As New ProgramFolder(), server As New FtpServer()
             Dim form As Form1 = program.Start()
