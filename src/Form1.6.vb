@@ -48,9 +48,9 @@ Partial Public Class Form1
             i = 0
         End If
 
-        ' Example: "12.Intro" leaves i at 3 after the dot, so the code returned is "12". With no
-        ' prefix, i is 0 and the result is "".
-        Return file.Substring(0, Math.Max(0, i - 1))
+        ' Example: "12.Intro" leaves i at 3 after the dot, so the code returned is "12"; the dot and
+        ' spaces of "12. Intro" are trimmed off. With no prefix, i is 0 and the result is "".
+        Return file.Substring(0, Math.Max(0, i - 1)).TrimEnd(" "c, "."c)
     End Function
 
     Private Function TruncatePrefixCodeBeforeString(ByVal filename As String) As String

@@ -398,7 +398,7 @@ Partial Public Class Form1
                 Exit Sub
             End Try
 
-            ext = FileExtension(file_path)
+            ext = FileExtension(file_path).ToLower
             If ext <> "doc" And ext <> "htm" And ext <> "php" Then
                 MessageBox.Show("You must select a MS-Word document for your home page.", "Select home page", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Else

@@ -25,12 +25,6 @@ Partial Public Class Form1
         inputPath_f = BackToForwardSlash(inputPath)
         Dim strFirstPage As String = TopOfPath(tbHome.Text)
 
-        'Create output folder if need be
-        If test_mode Then
-            outputPath = IO.Path.GetTempPath.TrimEnd("\") & "\cyrenix"
-            outputPath_f = BackToForwardSlash(outputPath)
-            IO.Directory.CreateDirectory(outputPath)
-        End If
         'Remove temporary web folder from TEMP
         If IO.Directory.Exists(IO.Path.GetTempPath.TrimEnd("\") & "\cyrenix") Then
             ' Read-only attributes are cleared first because a recursive Directory.Delete fails on
@@ -41,6 +35,13 @@ Partial Public Class Form1
             Catch ex As Exception
                 w("Error in attempt to delete: " & IO.Path.GetTempPath.TrimEnd("\") & "\cyrenix")
             End Try
+        End If
+
+        'Create output folder if need be
+        If test_mode Then
+            outputPath = IO.Path.GetTempPath.TrimEnd("\") & "\cyrenix"
+            outputPath_f = BackToForwardSlash(outputPath)
+            IO.Directory.CreateDirectory(outputPath)
         End If
 
         'Get select boxes options
@@ -108,11 +109,12 @@ Partial Public Class Form1
         If test_mode Then
             Call CopyDirs(programPath & "\includes", outputPath & "\includes")
             Call CopyDirs(templatePath & "\includes", outputPath & "\includes")
-            Dim fileExt As String = FileExtension(strFirstPage)
+            Dim fileExt As String = FileExtension(strFirstPage).ToLower
             ' In test mode .doc and .php pages are written as .htm, so index.htm becomes a copy of
-            ' the home page. For example, "About.doc" is copied from About.htm.
+            ' the home page. For example, "About.doc" is copied from About.htm. A home page named
+            ' index already is index.htm.
             If fileExt = "doc" Or fileExt = "php" Then fileExt = "htm"
-            File.Copy(outputPath & "\" & TruncateFileExtension(strFirstPage) & "." & fileExt, outputPath & "\index." & fileExt, True)
+            If TruncateFileExtension(strFirstPage) <> "index" Then File.Copy(outputPath & "\" & TruncateFileExtension(strFirstPage) & "." & fileExt, outputPath & "\index." & fileExt, True)
         Else
             Call ftp.MakeDir("includes")
             Call ftp.ChangeWorkDir("includes")
@@ -183,8 +185,8 @@ Partial Public Class Form1
 
         'Show the test
         If test_mode = True Then
-            Dim fileExt As String = FileExtension(strFirstPage)
-            If fileExt = "doc" Then fileExt = "htm"
+            Dim fileExt As String = FileExtension(strFirstPage).ToLower
+            If fileExt = "doc" Or fileExt = "php" Then fileExt = "htm"
 
             ' A single Browser window is reused while browseAlive is set. If it is hidden, it is
             ' shown maximized again rather than created anew.

@@ -89,9 +89,25 @@ Public Class PreviewTests
             Assert.Contains("menus[0].addItem(""#"", """" , 24, ""left"", ""About"", 1);", menu)
             Assert.Contains("/cyrenix/5.About/Team.htm"", """" , 20, ""left"", ""Team"", 0);", menu)
             Assert.True(menu.IndexOf("Intro") < menu.IndexOf("Plain"))
+            Assert.Equal("12", program.Private_("GetFilePrefixCode", Path.Combine(input, "12. Intro.doc")))
             ' The hidden page is still made; the plain page is copied as it is.
             Assert.Contains("<p>Hidden</p>", File.ReadAllText(Path.Combine(Output, "3x.Hidden.htm")))
             Assert.Equal("<html><body>plain</body></html>", File.ReadAllText(Path.Combine(Output, "4p.Plain.htm")))
+        End Using
+    End Sub
+
+    <Theory>
+    <InlineData("index.doc")>
+    <InlineData("Home.php")>
+    Public Sub AHomePageNamedIndexOrAPhpPageIsPreviewedAsIndexHtm(ByVal homePage As String)
+        Using program As New ProgramFolder()
+            Dim form As Form1 = program.Start()
+            Dim input As String = Directory.CreateDirectory(Path.Combine(program.Folder, "input")).FullName
+            File.WriteAllText(Path.Combine(input, homePage), "<html><body>Welcome</body></html>")
+            Generate(form, Path.Combine(input, homePage))
+            Assert.Equal("All done", program.Status)
+            Assert.Contains("Welcome", File.ReadAllText(Path.Combine(Output, "index.htm")))
+            Assert.EndsWith("index.htm", Application.OpenForms.OfType(Of Browser)().Single().AxWebBrowser1.LocationURL)
         End Using
     End Sub
 
