@@ -123,7 +123,7 @@ Partial Public Class Form1
 
         ' Test mode builds locally and skips the web server checks.
         If Not test_mode Then
-            If tbURL.Text Is Nothing Or tbFTPHost.Text Is Nothing Or tbFTPUser.Text Is Nothing Then
+            If tbURL.Text = "" Or tbFTPHost.Text = "" Or tbFTPUser.Text = "" Then
                 MessageBox.Show("Please specify your web server settings by clicking on the 'Settings' tab. In order not to repeat it again, please register and add a free package.", "No web server configured.", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1, MessageBoxOptions.DefaultDesktopOnly)
                 LabelWrite("")
                 Return False
@@ -398,8 +398,8 @@ Partial Public Class Form1
             End While
         Next
 
-        ' Index 0 means "not found", so <head>, </head> and the content marker can never sit on
-        ' the first template line.
+        ' Index 0 means "not found", so <head>, </head>, <body and the content marker can never
+        ' sit on the first template line.
         If prt_head = 0 Then
             LabelWrite("Template corrupt! <head> missing")
             Return False
@@ -408,8 +408,7 @@ Partial Public Class Form1
             LabelWrite("Template corrupt! </head> missing or not in own line")
             Return False
         End If
-        ' Only a template whose first line starts with <body is rejected here.
-        If prototipe(0).IndexOf("<body") = 0 Then
+        If prt_body = 0 Then
             LabelWrite("Template corrupt! <body  missing")
             Return False
         End If

@@ -255,7 +255,7 @@ Partial Public Class Form1
         Label1.ForeColor = Color.Black
         ' Or, not OrElse, so every condition is evaluated. "<not specified>" is the text shown
         ' when no FTP setting has been entered.
-        If tbFTPHost.Text Is Nothing Or tbFTPUser.Text Is Nothing Or tbFTPHost.Text = "<not specified>" Or tbFTPUser.Text = "<not specified>" Then
+        If tbFTPHost.Text = "" Or tbFTPUser.Text = "" Or tbFTPHost.Text = "<not specified>" Or tbFTPUser.Text = "<not specified>" Then
             MessageBox.Show("Please specify your web server settings by clicking on the 'settings' tab. In order not to complete it again, please register and add a free package.", "No web server configured.", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1, MessageBoxOptions.DefaultDesktopOnly)
             LabelWrite("")
             Exit Sub
@@ -290,7 +290,8 @@ Partial Public Class Form1
         pgBar.Value = 0
         pgBar.Refresh()
 
-        Call ftp.ChangeWorkDir(tbFTPDir.Text)
+        ' The FTP folder is taken from the server root, as Generate Website does.
+        Call ftp.ChangeWorkDir("/" & BackToForwardSlash(tbFTPDir.Text).Trim("/"c))
         Call ftp.MakeDir("webstats")
         Call ftp.ChangeWorkDir("webstats")
         updateRecords.LoadFile(cbTemplates.Text, programPath & "\updateRecords.dat")

@@ -60,6 +60,7 @@ Public Class AddOnTests
         Using program As New ProgramFolder(), server As New FtpServer()
             Dim form As Form1 = program.Start()
             server.Configure(form)
+            form.tbFTPDir.Text = "\site\"
             Unlock(form.cbWebstats)
             form.butSetupWebStats.Enabled = True
             form.TabControl1.SelectedTab = form.TabExtras
