@@ -15,9 +15,14 @@ Partial Public Class Form1
         programPath = Directory.GetCurrentDirectory.TrimEnd("\"c).TrimEnd("/"c)
 
         'Write hard link to Program path in windows directory
-        Dim sw As StreamWriter = New StreamWriter(Environ("SystemRoot").TrimEnd("\"c).TrimEnd("/"c) & "\cyrenix.ini", False, Encoding.Default)
-        sw.WriteLine("programPath=" & programPath)
-        sw.Close()
+        ' A user without write access to the system folder still gets a working program, only
+        ' without this link.
+        Try
+            Dim sw As StreamWriter = New StreamWriter(Environ("SystemRoot").TrimEnd("\"c).TrimEnd("/"c) & "\cyrenix.ini", False, Encoding.Default)
+            sw.WriteLine("programPath=" & programPath)
+            sw.Close()
+        Catch ex As Exception
+        End Try
 
         InstallVolumesIfNotYetInstalled()
 

@@ -17,6 +17,16 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub StartGoesOnWhenTheSystemFolderCannotBeWritten()
+        Using program As New ProgramFolder()
+            Environment.SetEnvironmentVariable("SystemRoot", Path.Combine(program.Folder, "missing"))
+            Dim form As Form1 = program.Start()
+            Assert.Equal("Basic", form.cbTemplates.Text)
+            Assert.Contains("Version 3.3", form.rtbUpdates.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ChoosingATemplateInEitherBoxSelectsItInTheOther()
         Using program As New ProgramFolder()
             program.Start().Close()
@@ -72,6 +82,8 @@ Public Class StartTests
             Dim input As String = Directory.CreateDirectory(Path.Combine(program.Folder, "input")).FullName
             File.WriteAllText(Path.Combine(input, "Home.doc"), "Welcome")
             File.WriteAllText(Path.Combine(input, "notes.txt"), "Notes")
+            ' The dialog opens in a folder that exists, whatever an earlier run left behind.
+            Form1.last_doc_path = program.Folder
             program.ChooseFile = Path.Combine(input, "notes.txt")
             form.ButtonSelectHomePage.PerformClick()
             Assert.Equal("You must select a MS-Word document for your home page.", program.Messages.Single())
