@@ -192,7 +192,7 @@ Partial Public Class Form1
 
     Private components As System.ComponentModel.IContainer
 
-    Public Declare Function UpdateWindow Lib "user32" (ByVal hWnd As Long) As Long
+    Public Declare Function UpdateWindow Lib "user32" (ByVal hWnd As IntPtr) As Boolean
 
     ''' <summary>
     ''' These flags are Shared, so every Form1 and any other class reads and writes the same value
