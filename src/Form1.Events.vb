@@ -4,15 +4,6 @@ Imports System.ComponentModel
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-#End Region
-
-#Region " private variables "
-
-    'Flags
-
-#End Region
-
 #Region " private functions "
 
     Private Sub butGo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butGo.Click

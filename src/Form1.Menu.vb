@@ -4,10 +4,6 @@ Imports Microsoft.VisualBasic
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-#Region " global variables "
-
-#End Region
-
     Private Sub GenerateMenuHead(ByVal nr As Integer, ByVal x As String, ByVal y As Integer, ByVal y_offset As Integer, ByVal type As MenuKindType)
         Dim buf As String
 

@@ -1,10 +1,6 @@
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-
-#End Region
-
     Private Function GetFilePrefixCode(ByVal file As String) As String
         file = TruncateFileExtension(TopOfPath(file))
 
