@@ -24,7 +24,7 @@ Partial Public Class Form1
             Try
                 IO.Directory.Delete(IO.Path.GetTempPath.TrimEnd("\") & "\cyrenix", True)
             Catch ex As Exception
-                w("Error in attempt to delete: " & IO.Path.GetTempPath.TrimEnd("\") & "\cyrenix")
+                WriteLog("Error in attempt to delete: " & IO.Path.GetTempPath.TrimEnd("\") & "\cyrenix")
             End Try
         End If
 
@@ -316,7 +316,7 @@ Partial Public Class Form1
         If IO.File.Exists(programPath & "\search\data.dat") Then IO.File.Delete(programPath & "\search\data.dat")
         If IO.File.Exists(programPath & "\search\index.dat") Then IO.File.Delete(programPath & "\search\index.dat")
     End Sub
-    Private Sub bDeleteCache_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butDeleteCache.Click
+    Private Sub butDeleteCache_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butDeleteCache.Click
         DeleteCache()
         MessageBox.Show("All tempory files are now deleted. This might cause your next web generation to be slower, but after that it will be normal again.", "Cache deleted", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, MessageBoxOptions.DefaultDesktopOnly)
         butDeleteCache.Enabled = False
@@ -536,7 +536,7 @@ Partial Public Class Form1
     End Function
     Public Shared Sub WriteSettingsToFile(ByVal file As String, ByVal var() As String, ByVal value() As String)
         ' If the array lengths differ, only a message is written and the file is left untouched.
-        If Not var.Length = value.Length Then w("Error in WriteSettingsToFile: Arrays must have same length") : Exit Sub
+        If Not var.Length = value.Length Then WriteLog("Error in WriteSettingsToFile: Arrays must have same length") : Exit Sub
 
         Dim sr As StreamWriter
         ' The file is overwritten and uses the system ANSI code page, the same encoding

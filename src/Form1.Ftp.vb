@@ -23,9 +23,7 @@ Partial Public Class Form1
     End Function
 
     Private Function FTPFileUpload(ByVal source As String, ByVal destination As String) As Boolean
-        Dim retc As Boolean
-        Dim complete As Boolean
-        Dim restoreToWorkDir As Object
+        Dim restoreToWorkDir As String
         Dim failures As Integer = 0
 
         ' A file is skipped when Earlier reports False for its recorded upload date against its
@@ -101,17 +99,8 @@ Retry1:
             ftp.WorkDir = restoreToWorkDir
         End If
 
-        complete = False
-
         'Do the upload
-        retc = ftp.MyUploadFile(source, destination, Me.pgBar2)
-
-        If retc = True Then
-            'if successful
-            complete = True
-        End If
-
-        If complete = True Then
+        If ftp.MyUploadFile(source, destination, Me.pgBar2) Then
             ' The write time is recorded only after a successful upload, keyed by web-relative
             ' path, so a failed file is sent again on the next run.
             updateRecords.AddUpdateFile(System.IO.File.GetLastWriteTime(source), WebRelativeTopOfPath(source))

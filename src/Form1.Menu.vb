@@ -194,7 +194,7 @@ Partial Public Class Form1
         Dim list2() As String
         Dim listID2() As MenuDirFileListIDType
         Dim ii As Integer
-        Dim dimens3 As Object
+        Dim bottom_count As Integer
         Dim jj As Integer
 
         LabelWrite("Creating Menu")
@@ -214,10 +214,10 @@ Partial Public Class Form1
             Else
                 ' The bottom row takes at most items_in_hor_menu entries after the top row's. For
                 ' example, with 6 per row and 15 entries, entries 13 to 15 appear in neither row.
-                dimens3 = Math.Min(items_in_hor_menu, list.Length - items_in_hor_menu)
-                ReDim list2(dimens3 - 1)
-                ReDim listID2(dimens3 - 1)
-                For ii = 0 To dimens3 - 1
+                bottom_count = Math.Min(items_in_hor_menu, list.Length - items_in_hor_menu)
+                ReDim list2(bottom_count - 1)
+                ReDim listID2(bottom_count - 1)
+                For ii = 0 To bottom_count - 1
                     list2(ii) = list(ii + items_in_hor_menu)
                     listID2(ii) = listID(ii + items_in_hor_menu)
                 Next

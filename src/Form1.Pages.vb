@@ -53,7 +53,7 @@ Partial Public Class Form1
         Dim styleBegin, styleEnd, bodyBegin, bodyEnd, subs_index As Integer
         Dim file_out, fTruncate, out_link_ref As String
         Dim index As Integer
-        Dim EmailAddress As String
+        Dim path_to_root As String
         Dim streamReader As StreamReader
         Dim streamWriter As StreamWriter
         Dim line As String
@@ -183,14 +183,14 @@ Partial Public Class Form1
             streamWriter.WriteLine("<?php")
             streamWriter.WriteLine("define(""_BBC_PAGE_NAME"", """ & rel_path & "\" & TruncateFileExtension(TruncatePrefixCodeBeforeString(TopOfPath(file_in))) & """);")
 
-            EmailAddress = ""
+            path_to_root = ""
             For index = 0 To rel_path.Length - 1
                 If rel_path.Chars(index) = "\" Or rel_path.Chars(index) = "/" Then
-                    EmailAddress = EmailAddress & "../"
+                    path_to_root = path_to_root & "../"
                 End If
             Next
 
-            streamWriter.WriteLine("define(""_BBCLONE_DIR"", """ & EmailAddress & "webstats/"");")
+            streamWriter.WriteLine("define(""_BBCLONE_DIR"", """ & path_to_root & "webstats/"");")
             streamWriter.WriteLine("define(""COUNTER"", _BBCLONE_DIR.""mark_page.php"");")
             streamWriter.WriteLine("if (is_readable(COUNTER)) include_once(COUNTER);")
             streamWriter.WriteLine("?>")
@@ -228,7 +228,6 @@ Partial Public Class Form1
 
         Dim file_new, fTruncate As String
         Dim e As Exception
-        Dim directories_s As String
 
         'Do the conversion of the Word doc to HTML
         Try
@@ -280,7 +279,6 @@ Partial Public Class Form1
         End If
 
         file_new = inputPath & rel_path & "\" & fTruncate & ".htm"
-        directories_s = inputPath & rel_path & "\" & fTruncate & "_files"
 
         'File search engine on first pass
         If cbSearchEngine.Checked And Not test_mode Then SearchEngine.DoHtmlFile(file_new, tbURL.Text & BackToForwardSlash(rel_path) & "/" & TruncateFileExtension(TopOfPath(file_path)) & ".php")
@@ -370,7 +368,7 @@ Partial Public Class Form1
     End Function
 
     'Get the home page
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSelectHomePage.Click
+    Private Sub ButtonSelectHomePage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSelectHomePage.Click
         'Show the dialog and get result.
         Dim result As System.Windows.Forms.DialogResult
         Dim file_path, ext As String

@@ -11,15 +11,15 @@ Partial Public Class Form1
 
     Private Function PreRun() As Boolean
         ' The URL keeps no trailing slash, so "/" can be appended when links are built.
-        tbURL.Text = BackToForwardSlash(tbURL.Text).TrimEnd(CChar("/"))
+        tbURL.Text = BackToForwardSlash(tbURL.Text).TrimEnd("/"c)
         ' The path from root becomes "/a/b" with one leading slash and no trailing slash, or ""
         ' for the root itself.
-        tbPathFromRoot.Text = "/" & BackToForwardSlash(tbPathFromRoot.Text).TrimEnd(CChar("/")).TrimStart(CChar("/"))
+        tbPathFromRoot.Text = "/" & BackToForwardSlash(tbPathFromRoot.Text).TrimEnd("/"c).TrimStart("/"c)
         If tbPathFromRoot.Text = "/" Then
             tbPathFromRoot.Text = ""
         End If
         ' The FTP directory keeps no leading or trailing slash.
-        tbFTPDir.Text = BackToForwardSlash(tbFTPDir.Text).TrimEnd(CChar("/")).TrimStart(CChar("/"))
+        tbFTPDir.Text = BackToForwardSlash(tbFTPDir.Text).TrimEnd("/"c).TrimStart("/"c)
 
         Dim reader As StreamReader
         Dim baseReader As StreamReader
@@ -28,30 +28,30 @@ Partial Public Class Form1
             reader = New StreamReader(templatePath & "\menu.cfg", System.Text.Encoding.Default)
         ElseIf File.Exists(templatePath & "\data2.dat") Then
             baseReader = New StreamReader(templatePath & "\data2.dat", System.Text.Encoding.Default)
-            Dim DES As New RijndaelManaged
-            Dim desdencrypt As CryptoStream
-            desdencrypt = New CryptoStream(baseReader.BaseStream, Me.keyCFG(DES), CryptoStreamMode.Read)
-            reader = New StreamReader(desdencrypt)
+            Dim Rijn As New RijndaelManaged
+            Dim cStream As CryptoStream
+            cStream = New CryptoStream(baseReader.BaseStream, Me.keyCFG(Rijn), CryptoStreamMode.Read)
+            reader = New StreamReader(cStream)
         Else
             ShowError("Template's menu config file missing.", "Template corrupt")
             LabelWrite("")
             Return False
         End If
-        Dim jm2w As Integer = 0
-        Dim jmh_c As String
-        Dim jmh_s As String
-        Dim jmh_t As String
-        Dim jmh_txt As String
-        Dim jmh_bc As String
-        Dim jmh_h As String
-        Dim jmh_bo As String
-        Dim jmh_btc As String
-        Dim jmh_gap As String
-        Dim jmh_br As String
-        Dim jmh_tc As String
-        Dim jmh_atc As String
-        Dim jmh_stc As String
-        Dim jmh_satc As String
+        Dim menu_max_width As Integer = 0
+        Dim submenu_font_size As String
+        Dim menu_font As String
+        Dim menu_font_size As String
+        Dim menu_padding As String
+        Dim submenu_active_text_style As String
+        Dim menu_active_text_style As String
+        Dim submenu_text_style As String
+        Dim menu_text_style As String
+        Dim submenu_padding As String
+        Dim submenu_font As String
+        Dim menu_text_color As String
+        Dim menu_active_text_color As String
+        Dim submenu_text_color As String
+        Dim submenu_active_text_color As String
         Dim menu_border As String
         Dim menu_border_color As String
 
@@ -68,39 +68,39 @@ Partial Public Class Form1
                 menu_allign = s.Substring(7)
             ElseIf s.IndexOf("horizontalMenuMaxWidth=") = 0 Then
                 ' A non-numeric value throws. The same applies to y= below.
-                jm2w = CInt(s.Substring(23))
+                menu_max_width = CInt(s.Substring(23))
             ElseIf s.IndexOf("x=") = 0 Then
                 menu_x = s.Substring(2)
             ElseIf s.IndexOf("y=") = 0 Then
                 menu_y = CInt(s.Substring(2))
             ElseIf s.IndexOf("fontsize=") = 0 Then
-                jmh_t = s.Substring(9)
+                menu_font_size = s.Substring(9)
             ElseIf s.IndexOf("font=") = 0 Then
-                jmh_s = s.Substring(5)
+                menu_font = s.Substring(5)
             ElseIf s.IndexOf("subfontsize=") = 0 Then
-                jmh_c = s.Substring(12)
+                submenu_font_size = s.Substring(12)
             ElseIf s.IndexOf("subfont=") = 0 Then
-                jmh_br = s.Substring(8)
+                submenu_font = s.Substring(8)
             ElseIf s.IndexOf("padding=") = 0 Then
-                jmh_txt = s.Substring(8)
+                menu_padding = s.Substring(8)
             ElseIf s.IndexOf("subpadding=") = 0 Then
-                jmh_gap = s.Substring(11)
+                submenu_padding = s.Substring(11)
             ElseIf s.IndexOf("text_style=") = 0 Then
-                jmh_btc = s.Substring(11)
+                menu_text_style = s.Substring(11)
             ElseIf s.IndexOf("active_text_style=") = 0 Then
-                jmh_h = s.Substring(18)
+                menu_active_text_style = s.Substring(18)
             ElseIf s.IndexOf("subtext_style=") = 0 Then
-                jmh_bo = s.Substring(14)
+                submenu_text_style = s.Substring(14)
             ElseIf s.IndexOf("subactive_text_style=") = 0 Then
-                jmh_bc = s.Substring(21)
+                submenu_active_text_style = s.Substring(21)
             ElseIf s.IndexOf("text_color=") = 0 Then
-                jmh_tc = s.Substring(11)
+                menu_text_color = s.Substring(11)
             ElseIf s.IndexOf("active_text_color=") = 0 Then
-                jmh_atc = s.Substring(18)
+                menu_active_text_color = s.Substring(18)
             ElseIf s.IndexOf("subtext_color=") = 0 Then
-                jmh_stc = s.Substring(14)
+                submenu_text_color = s.Substring(14)
             ElseIf s.IndexOf("subactive_text_color=") = 0 Then
-                jmh_satc = s.Substring(21)
+                submenu_active_text_color = s.Substring(21)
             ElseIf s.IndexOf("subborder_color=") = 0 Then
                 menu_border_color = s.Substring(16)
                 ' An empty subborder colour means no submenu border. Black is set only so the
@@ -138,7 +138,7 @@ Partial Public Class Form1
 
         ' A missing y= key is caught only while menu_y still holds -1. Every other key counts as
         ' missing while its variable is Nothing.
-        If menu_allign Is Nothing Or menu_x Is Nothing Or menu_y = -1 Or jmh_t Is Nothing Or jmh_s Is Nothing Or jmh_c Is Nothing Or jmh_br Is Nothing Or jmh_txt Is Nothing Or jmh_gap Is Nothing Or jmh_btc Is Nothing Or jmh_h Is Nothing Or jmh_bo Is Nothing Or jmh_bc Is Nothing Or jmh_tc Is Nothing Or jmh_atc Is Nothing Or jmh_stc Is Nothing Or jmh_satc Is Nothing Or menu_border_color Is Nothing Then
+        If menu_allign Is Nothing Or menu_x Is Nothing Or menu_y = -1 Or menu_font_size Is Nothing Or menu_font Is Nothing Or submenu_font_size Is Nothing Or submenu_font Is Nothing Or menu_padding Is Nothing Or submenu_padding Is Nothing Or menu_text_style Is Nothing Or menu_active_text_style Is Nothing Or submenu_text_style Is Nothing Or submenu_active_text_style Is Nothing Or menu_text_color Is Nothing Or menu_active_text_color Is Nothing Or submenu_text_color Is Nothing Or submenu_active_text_color Is Nothing Or menu_border_color Is Nothing Then
             LabelWrite("Template corrupt! Menu variables missing...")
             Return False
         End If
@@ -157,16 +157,16 @@ Partial Public Class Form1
         Dim same_lines As Boolean = False
         If menu_allign = "horizontal" Then
             ' A horizontal menu cannot be laid out without horizontalMenuMaxWidth.
-            If jm2w = 0 Then
+            If menu_max_width = 0 Then
                 LabelWrite("Template corrupt! Max horizontal menu width missing")
                 Return False
             End If
             Dim menuItemsCount As Integer = CountMenuLinksInDirRoot(inputPath)
             ' Each horizontal item is as wide as bgmenu.gif, so capacity is how many fit in the
-            ' maximum width. With jm2w 600 and width 120, capacity is 5. Seven items give
+            ' maximum width. With menu_max_width 600 and width 120, capacity is 5. Seven items give
             ' Ceiling(7/2) = 4 per row over two rows. Eleven or more items give 5 per row, and
             ' items beyond 10 are left out.
-            Dim capacity As Integer = System.Math.Floor(jm2w / CType(menu_width, Double))
+            Dim capacity As Integer = System.Math.Floor(menu_max_width / CType(menu_width, Double))
             If menuItemsCount > capacity Then
                 If menuItemsCount > capacity * 2 Then
                     items_in_hor_menu = capacity
@@ -200,9 +200,9 @@ Partial Public Class Form1
             webPath = tbPathFromRoot.Text
         End If
         jmh_basic4 = ", 0, "
-        jmh_basic5 = ", ""img:" & webPath & "/includes/bgsubmenu.gif"", ""img:" & webPath & "/includes/bgsubmenu2.gif"", """ & jmh_br & """, " & jmh_c & ", """ & jmh_bo & """, """ & jmh_bc & """, """ & jmh_stc & """, """ & jmh_satc & """, " & menu_border & ", """ & menu_border_color & """, " & jmh_gap & ", ""rollover:" & webPath & "/includes/arrowright.gif:" & webPath & "/includes/arrowright.gif"", "
+        jmh_basic5 = ", ""img:" & webPath & "/includes/bgsubmenu.gif"", ""img:" & webPath & "/includes/bgsubmenu2.gif"", """ & submenu_font & """, " & submenu_font_size & ", """ & submenu_text_style & """, """ & submenu_active_text_style & """, """ & submenu_text_color & """, """ & submenu_active_text_color & """, " & menu_border & ", """ & menu_border_color & """, " & submenu_padding & ", ""rollover:" & webPath & "/includes/arrowright.gif:" & webPath & "/includes/arrowright.gif"", "
         jmh_basic5 += "false, true, "
-        jmh_basic5root = ", ""img:" & webPath & "/includes/bgmenu.gif"", ""img:" & webPath & "/includes/bgmenu2.gif"", """ & jmh_s & """, " & jmh_t & ", """ & jmh_btc & """, """ & jmh_h & """, """ & jmh_tc & """, """ & jmh_atc & """, 0, """", " & jmh_txt & ", """
+        jmh_basic5root = ", ""img:" & webPath & "/includes/bgmenu.gif"", ""img:" & webPath & "/includes/bgmenu2.gif"", """ & menu_font & """, " & menu_font_size & ", """ & menu_text_style & """, """ & menu_active_text_style & """, """ & menu_text_color & """, """ & menu_active_text_color & """, 0, """", " & menu_padding & ", """
         jmh_basic5root += """, false, true, "
         jmh_basic6 = ", false, 0, true, 0, 0, ""black"");"
         jmi_basic1 = "menus["
@@ -224,8 +224,8 @@ Partial Public Class Form1
         jmenu2root = "] = new menu(" & wid & ", """ & menu_allign & """, " & menu_x & ", " & menu_y & ", 0, 0, ""img:"
         jmenu3 = "/includes/bgsubmenu.gif"", ""img:"
         jmenu3root = "/includes/bgmenu.gif"", ""img:"
-        jmenu4 = "/includes/bgsubmenu2.gif"", """ & jmh_br & """, " & jmh_c & ", """ & jmh_bo & """, """ & jmh_bc & """, """ & jmh_stc & """, """ & jmh_satc & """, " & menu_border & ", """ & menu_border_color & """, " & jmh_gap & ", ""rollover:/"
-        jmenu4root = "/includes/bgmenu2.gif"", """ & jmh_s & """, " & jmh_t & ", """ & jmh_btc & """, """ & jmh_h & """, """ & jmh_tc & """, """ & jmh_atc & """, 0, """", " & jmh_txt & ", """
+        jmenu4 = "/includes/bgsubmenu2.gif"", """ & submenu_font & """, " & submenu_font_size & ", """ & submenu_text_style & """, """ & submenu_active_text_style & """, """ & submenu_text_color & """, """ & submenu_active_text_color & """, " & menu_border & ", """ & menu_border_color & """, " & submenu_padding & ", ""rollover:/"
+        jmenu4root = "/includes/bgmenu2.gif"", """ & menu_font & """, " & menu_font_size & ", """ & menu_text_style & """, """ & menu_active_text_style & """, """ & menu_text_color & """, """ & menu_active_text_color & """, 0, """", " & menu_padding & ", """
         jmenu5 = "/includes/arrowright.gif:/"
         jmenu5root = ""
         jmenu6 = "/includes/arrowright.gif"", false, true, false, false, 0, true, 0, 0, ""black"");"
@@ -259,10 +259,10 @@ Partial Public Class Form1
             reader = New StreamReader(templatePath & "\index.htm", System.Text.Encoding.Default)
         ElseIf File.Exists(templatePath & "\data1.dat") Then
             baseReader = New StreamReader(templatePath & "\data1.dat", System.Text.Encoding.Default)
-            Dim DES As New RijndaelManaged
-            Dim desdencrypt As CryptoStream
-            desdencrypt = New CryptoStream(baseReader.BaseStream, Me.keyHTM(DES), CryptoStreamMode.Read)
-            reader = New StreamReader(desdencrypt)
+            Dim Rijn As New RijndaelManaged
+            Dim cStream As CryptoStream
+            cStream = New CryptoStream(baseReader.BaseStream, Me.keyHTM(Rijn), CryptoStreamMode.Read)
+            reader = New StreamReader(cStream)
         Else
             ShowError("Template's html file missing.", "Template corrupt")
             LabelWrite("")
@@ -296,27 +296,27 @@ Partial Public Class Form1
         For x = 0 To prototipe.Length - 1
             ' Markers are matched after stripping leading tabs and then leading spaces. A line
             ' indented with a space before a tab is not matched.
-            If prototipe(x).TrimStart(CChar(vbTab)).TrimStart(CChar(" ")).IndexOf("<title>") = 0 Then
+            If prototipe(x).TrimStart(CChar(vbTab)).TrimStart(" "c).IndexOf("<title>") = 0 Then
                 ' The template's own title line is dropped.
                 prototipe(x) = ""
-            ElseIf prototipe(x).TrimStart(CChar(vbTab)).TrimStart(CChar(" ")).IndexOf("<head") = 0 Then
+            ElseIf prototipe(x).TrimStart(CChar(vbTab)).TrimStart(" "c).IndexOf("<head") = 0 Then
                 prt_head = x
-            ElseIf prototipe(x).TrimStart(CChar(vbTab)).TrimStart(CChar(" ")).IndexOf("</head") = 0 Then
+            ElseIf prototipe(x).TrimStart(CChar(vbTab)).TrimStart(" "c).IndexOf("</head") = 0 Then
                 prt_head2 = x
             ElseIf prototipe(x).IndexOf("<body") = 0 Then
                 prt_body = x
-            ElseIf prototipe(x).TrimStart(CChar(vbTab)).TrimStart(CChar(" ")).IndexOf("<!-- CyreNix Company Name -->") = 0 Then
+            ElseIf prototipe(x).TrimStart(CChar(vbTab)).TrimStart(" "c).IndexOf("<!-- CyreNix Company Name -->") = 0 Then
                 prototipe(x) = tbCName.Text
-            ElseIf prototipe(x).TrimStart(CChar(vbTab)).TrimStart(CChar(" ")).IndexOf("<!-- CyreNix Company Slogan -->") = 0 Then
+            ElseIf prototipe(x).TrimStart(CChar(vbTab)).TrimStart(" "c).IndexOf("<!-- CyreNix Company Slogan -->") = 0 Then
                 prototipe(x) = tbCSlogan.Text
-            ElseIf prototipe(x).TrimStart(CChar(vbTab)).TrimStart(CChar(" ")).IndexOf("<!-- CyreNix Content -->") = 0 Then
+            ElseIf prototipe(x).TrimStart(CChar(vbTab)).TrimStart(" "c).IndexOf("<!-- CyreNix Content -->") = 0 Then
                 prt_content = x
-            ElseIf prototipe(x).TrimStart(CChar(vbTab)).TrimStart(CChar(" ")).IndexOf("<a href=""index.php""><!-- CyreNix Home link-->") = 0 Then
+            ElseIf prototipe(x).TrimStart(CChar(vbTab)).TrimStart(" "c).IndexOf("<a href=""index.php""><!-- CyreNix Home link-->") = 0 Then
                 prototipe(x) = "<a href=""index.php"">"
                 If test_mode Or cbHTMLOnly.Checked Then
                     prototipe(x) = "<a href=""index.htm"">"
                 End If
-            ElseIf prototipe(x).TrimStart(CChar(vbTab)).TrimStart(CChar(" ")).IndexOf("<!-- CyreNix Search link start-->") = 0 Then
+            ElseIf prototipe(x).TrimStart(CChar(vbTab)).TrimStart(" "c).IndexOf("<!-- CyreNix Search link start-->") = 0 Then
                 prototipe(x) = ""
                 If cbSearchEngine.Checked Then
                     prototipe(x + 1) = "<a href=""search/index.php"">"
@@ -326,19 +326,19 @@ Partial Public Class Form1
                     i = x + 2
                     ' The end marker must follow the start marker. Neither loop stops at the last
                     ' line on its own.
-                    Do While prototipe(i).TrimStart(CChar(vbTab)).TrimStart(CChar(" ")).IndexOf("<!-- CyreNix Search link end-->") <> 0
+                    Do While prototipe(i).TrimStart(CChar(vbTab)).TrimStart(" "c).IndexOf("<!-- CyreNix Search link end-->") <> 0
                         i += 1
                     Loop
                     prototipe(i) = ""
                 Else
                     i = x + 1
-                    Do While prototipe(i).TrimStart(CChar(vbTab)).TrimStart(CChar(" ")).IndexOf("<!-- CyreNix Search link end-->") <> 0
+                    Do While prototipe(i).TrimStart(CChar(vbTab)).TrimStart(" "c).IndexOf("<!-- CyreNix Search link end-->") <> 0
                         prototipe(i) = ""
                         i += 1
                     Loop
                     prototipe(i) = ""
                 End If
-            ElseIf prototipe(x).TrimStart(CChar(vbTab)).TrimStart(CChar(" ")).IndexOf("<!-- CyreNix Sitemap link start-->") = 0 Then
+            ElseIf prototipe(x).TrimStart(CChar(vbTab)).TrimStart(" "c).IndexOf("<!-- CyreNix Sitemap link start-->") = 0 Then
                 prototipe(x) = ""
                 If cbSitemap.Checked Then
                     prototipe(x + 1) = "<a href=""sitemap.php"">"
@@ -346,22 +346,22 @@ Partial Public Class Form1
                         prototipe(x + 1) = "<a href=""sitemap.htm"">"
                     End If
                     i = x + 2
-                    Do While prototipe(i).TrimStart(CChar(vbTab)).TrimStart(CChar(" ")).IndexOf("<!-- CyreNix Sitemap link end-->") <> 0
+                    Do While prototipe(i).TrimStart(CChar(vbTab)).TrimStart(" "c).IndexOf("<!-- CyreNix Sitemap link end-->") <> 0
                         i += 1
                     Loop
                     prototipe(i) = ""
                 Else
                     i = x + 1
-                    Do While prototipe(i).TrimStart(CChar(vbTab)).TrimStart(CChar(" ")).IndexOf("<!-- CyreNix Sitemap link end-->") <> 0
+                    Do While prototipe(i).TrimStart(CChar(vbTab)).TrimStart(" "c).IndexOf("<!-- CyreNix Sitemap link end-->") <> 0
                         prototipe(i) = ""
                         i += 1
                     Loop
                     prototipe(i) = ""
                 End If
-            ElseIf prototipe(x).TrimStart(CChar(vbTab)).TrimStart(CChar(" ")).IndexOf("<!-- CyreNix 2e Horizontal Menu start -->") = 0 Then
+            ElseIf prototipe(x).TrimStart(CChar(vbTab)).TrimStart(" "c).IndexOf("<!-- CyreNix 2e Horizontal Menu start -->") = 0 Then
                 prototipe(x) = ""
                 i = x + 1
-                Do While prototipe(i).TrimStart(CChar(vbTab)).TrimStart(CChar(" ")).IndexOf("<!-- CyreNix 2e Horizontal Menu end -->") <> 0
+                Do While prototipe(i).TrimStart(CChar(vbTab)).TrimStart(" "c).IndexOf("<!-- CyreNix 2e Horizontal Menu end -->") <> 0
                     If same_lines = False Then
                         prototipe(i) = ""
                     End If
@@ -455,9 +455,8 @@ Partial Public Class Form1
         Dim fileList As String()
         fileList = Directory.GetFiles(path)
         For i = 0 To fileList.Length - 1
-            ' Bit 1 is FileAttributes.ReadOnly. Setting Archive replaces all attributes, so hidden
-            ' and system flags are cleared too.
-            If (CType(File.GetAttributes(fileList(i)), Integer) And 1) = 1 Then
+            ' Setting Archive replaces all attributes, so hidden and system flags are cleared too.
+            If (File.GetAttributes(fileList(i)) And FileAttributes.ReadOnly) = FileAttributes.ReadOnly Then
                 File.SetAttributes(fileList(i), FileAttributes.Archive)
             End If
         Next i

@@ -7,7 +7,7 @@ Partial Public Class Form1
 
 #Region "Start up"
 
-    Shared Sub w(ByVal str As String)
+    Shared Sub WriteLog(ByVal str As String)
         Console.WriteLine(str)
     End Sub
 

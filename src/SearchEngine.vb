@@ -380,7 +380,6 @@ Loop1:
 	Private Sub getword()
 		word = ""
 		Dim char1 As Char = Nothing
-		Dim char2 As Char = char1
 		char1 = GetNextChar()
 		' At end of file the word stays empty; the last character is never added to a word.
 		If fileString.Length = filepos Then Exit Sub ' do not loop again, symbol end of file

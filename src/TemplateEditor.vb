@@ -21,7 +21,7 @@ Partial Class TemplateEditor
         InitializeComponent()
     End Sub
 
-    Sub w(ByVal str As String)
+    Sub WriteLog(ByVal str As String)
         Console.WriteLine(str)
     End Sub
 
@@ -34,7 +34,7 @@ Partial Class TemplateEditor
     Sub ShowAndResize(ByVal template_index As Integer)
         ' Out-of-range indexes are only logged, and the form is not shown.
         If template_index < 0 Or template_index >= Form1.templateList.Length Then
-            w("Error in ShowAndResize: template index out of bounds >> " & template_index)
+            WriteLog("Error in ShowAndResize: template index out of bounds >> " & template_index)
             Exit Sub
         End If
         LoadTemplateList(template_index)
@@ -108,7 +108,7 @@ Partial Class TemplateEditor
             ' whatever is left.
             System.IO.Directory.Delete(templateTempPath, True)
         Catch ex As Exception
-            w("Error in attempt to delete: " & templateTempPath)
+            WriteLog("Error in attempt to delete: " & templateTempPath)
         End Try
         System.IO.Directory.CreateDirectory(templateTempPath & "\includes")
         CopyTemplateFilesToTempDir()
@@ -160,7 +160,7 @@ Partial Class TemplateEditor
         busy = True
         If templatePath = "" Then templatePath = Me.templatePath
         If templatePath = "" Then
-            w("Error in TransformTemplateToVersion3IfNecessary - I don't know what directory the template is")
+            WriteLog("Error in TransformTemplateToVersion3IfNecessary - I don't know what directory the template is")
             busy = False
             Exit Sub
         End If
@@ -374,13 +374,12 @@ Partial Class TemplateEditor
 
         Dim TOP_BACK As String = ", false, 0, true, 0, 0, ""black"");"
 
-        Dim Mname As String = "menus["
-        Dim dfn As String = "].addItem("""
+        Dim ADD_ITEM As String = "].addItem("""
         Dim SUB_MENU_ITEM As String = """, """" , " & left_unstretched_bgsubmenu_height & ", ""left"", """
         Dim MENU_ITEM As String = """, """" , " & left_unstretched_bgmenu_height & ", ""left"", """
         Dim center As String = """, """" , " & left_unstretched_bgmenu_width & ", ""center"", """
         Dim com As String = """, "
-        Dim EYE As String = ");"
+        Dim ITEM_END As String = ");"
 
         Dim txtwrite As New System.IO.StreamWriter(templateTempPath & "\includes\config.js", False, System.Text.Encoding.Default)
         txtwrite.WriteLine("function init()")
@@ -393,18 +392,18 @@ Partial Class TemplateEditor
         If MENU_STYLE = "horizontal" Then MENU_ITEM_ = center
         ' Example item: menus[0].addItem("index.htm", "" , 25, "left", "Home", 0); for a
         ' horizontal menu the 25/"left" part becomes 150/"center", taken from the bgmenu width.
-        txtwrite.WriteLine(Mname & 0 & dfn & "index.htm" & MENU_ITEM_ & "Home" & com & 0 & EYE)
+        txtwrite.WriteLine(MENUS_ & 0 & ADD_ITEM & "index.htm" & MENU_ITEM_ & "Home" & com & 0 & ITEM_END)
         ' About Us is the only item given 1, and menus[1] below is the only submenu written.
-        txtwrite.WriteLine(Mname & 0 & dfn & "index.htm" & MENU_ITEM_ & "About Us" & com & 1 & EYE)
-        txtwrite.WriteLine(Mname & 0 & dfn & "index.htm" & MENU_ITEM_ & "Search" & com & 0 & EYE)
-        txtwrite.WriteLine(Mname & 0 & dfn & "index.htm" & MENU_ITEM_ & "Contact Us" & com & 0 & EYE)
+        txtwrite.WriteLine(MENUS_ & 0 & ADD_ITEM & "index.htm" & MENU_ITEM_ & "About Us" & com & 1 & ITEM_END)
+        txtwrite.WriteLine(MENUS_ & 0 & ADD_ITEM & "index.htm" & MENU_ITEM_ & "Search" & com & 0 & ITEM_END)
+        txtwrite.WriteLine(MENUS_ & 0 & ADD_ITEM & "index.htm" & MENU_ITEM_ & "Contact Us" & com & 0 & ITEM_END)
         txtwrite.WriteLine("")
         ' The submenu is always vertical, placed at 0,0, and sized from bgsubmenu.gif.
         txtwrite.WriteLine(MENUS_ & 1 & VERTICAL_BACK & 0 & BACK & 0 & SUB_BACK & 0 & SUB_IMG & "false" & TOP_BACK)
 
-        txtwrite.WriteLine(Mname & 1 & dfn & "index.htm" & SUB_MENU_ITEM & "History" & com & 0 & EYE)
-        txtwrite.WriteLine(Mname & 1 & dfn & "index.htm" & SUB_MENU_ITEM & "Our Mission" & com & 0 & EYE)
-        txtwrite.WriteLine(Mname & 1 & dfn & "index.htm" & SUB_MENU_ITEM & "Our Policy" & com & 0 & EYE)
+        txtwrite.WriteLine(MENUS_ & 1 & ADD_ITEM & "index.htm" & SUB_MENU_ITEM & "History" & com & 0 & ITEM_END)
+        txtwrite.WriteLine(MENUS_ & 1 & ADD_ITEM & "index.htm" & SUB_MENU_ITEM & "Our Mission" & com & 0 & ITEM_END)
+        txtwrite.WriteLine(MENUS_ & 1 & ADD_ITEM & "index.htm" & SUB_MENU_ITEM & "Our Policy" & com & 0 & ITEM_END)
         txtwrite.WriteLine("")
         txtwrite.WriteLine("}")
         txtwrite.Close()
@@ -598,7 +597,7 @@ Partial Class TemplateEditor
                     Panel5.BackColor = System.Drawing.ColorTranslator.FromHtml(input_line.Substring(16))
                 End If
             Catch ex As Exception
-                w("Some variables in the menu settings file might be corrupt")
+                WriteLog("Some variables in the menu settings file might be corrupt")
             End Try
 
         End While
@@ -748,7 +747,7 @@ Partial Class TemplateEditor
         End If
     End Sub
     Private Sub SelectPossibleNewImage(ByRef pb As PictureBox)
-        Dim extension As Object
+        Dim extension As String
         Dim i As System.Drawing.Image
         extension = Form1.FileExtension(pb.Text).ToLower
         If extension = "gif" Then
@@ -1010,13 +1009,7 @@ Partial Class TemplateEditor
 
     End Sub
     Private Sub OpenFileDialog1_FileOk(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles OpenFileDialog1.FileOk
-        Dim path As String
-        With Me.OpenFileDialog1
-            path = .FileName
-            Dim p As String = Form1.PathOfTop(path)
-            .FileName = path
-            ' Remembers the chosen file's folder so the next image dialog opens there.
-            Form1.last_image_path = p
-        End With
+        ' Remembers the chosen file's folder so the next image dialog opens there.
+        Form1.last_image_path = Form1.PathOfTop(Me.OpenFileDialog1.FileName)
     End Sub
 End Class
