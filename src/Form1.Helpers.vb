@@ -185,14 +185,14 @@ Partial Public Class Form1
         Return path.Substring(0, toTop - 1)
     End Function
 
-    Private Sub WriteArray1(ByRef ar As Array)
+    Private Sub WriteMenuLines(ByRef ar As Array)
         Dim i As String
         For Each i In ar
             MenuConfigBox.AppendText(i & ChrW(13))
         Next
     End Sub
 
-    Private Sub Write1(ByRef s As String)
+    Private Sub WriteMenuLine(ByRef s As String)
         MenuConfigBox.AppendText(s & ChrW(13))
     End Sub
 

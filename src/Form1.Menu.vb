@@ -8,15 +8,15 @@ Partial Public Class Form1
         Dim buf As String
 
         buf = ""
-        Write1(buf)
+        WriteMenuLine(buf)
         ' Only the vertical kinds use the plain fragments with "false". RootVer and both
         ' horizontal roots use the root fragments with "true".
         If type = MenuKindType.VerNorm Or type = MenuKindType.VerTop Then
             buf = jmh_basic1 & nr & jmh_basic2 & x & jmh_basic3 & y & jmh_basic4 & y_offset & jmh_basic5 & "false" & jmh_basic6
-            Write1(buf)
+            WriteMenuLine(buf)
         Else
             buf = jmh_basic1 & nr & jmh_basic2root & x & jmh_basic3 & y & jmh_basic4 & y_offset & jmh_basic5root & "true" & jmh_basic6
-            Write1(buf)
+            WriteMenuLine(buf)
         End If
     End Sub
 
@@ -40,7 +40,7 @@ Partial Public Class Form1
         Else
             buf = jmi_basic1 & nr & jmi_basic2 & link & jmi_basic3 & display & jmi_basic4 & popup_nr & jmi_basic5
         End If
-        Write1(buf)
+        WriteMenuLine(buf)
     End Sub
 
     ''' <summary>
@@ -200,8 +200,8 @@ Partial Public Class Form1
         LabelWrite("Creating Menu")
         ' Cleared so text from an earlier run is not carried into config.js.
         MenuConfigBox.Clear()
-        Write1("function init()")
-        Write1("{")
+        WriteMenuLine("function init()")
+        WriteMenuLine("{")
 
         DirFileListMenu(inputPath, list, listID)
 
@@ -241,7 +241,7 @@ Partial Public Class Form1
         End If
 
 
-        Write1("}")
+        WriteMenuLine("}")
         ' Saved under the program folder, not the output folder.
         MenuConfigBox.SaveFile(programPath & "/includes/config.js", RichTextBoxStreamType.PlainText)
     End Sub

@@ -130,9 +130,9 @@ exitSF:
     End Function
 
     Public Function Earlier(ByVal date1 As Date, ByVal date2 As Date) As Boolean
-        ' Dividing Ticks by 10,000,000 gives whole seconds, so any fraction of a second is
+        ' Dividing Ticks by TicksPerSecond gives whole seconds, so any fraction of a second is
         ' ignored. For example, 12:00:00.2 against 12:00:00.9 returns False.
-        If Math.Floor(CDbl(date1.Ticks) / 10000000) < Math.Floor(CDbl(date2.Ticks) / 10000000) Then Return True
+        If Math.Floor(CDbl(date1.Ticks) / TimeSpan.TicksPerSecond) < Math.Floor(CDbl(date2.Ticks) / TimeSpan.TicksPerSecond) Then Return True
         Return False
     End Function
 
