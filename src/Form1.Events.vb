@@ -93,7 +93,7 @@ Partial Public Class Form1
         'Generate main website
         LabelWrite("Generating main website files...")
         ' Generation starts at the root of the input folder, and a False result aborts the run.
-        If Not DoDir("") Then ftp.Disconnect() : buf_WordApp.Application.Quit(buf_missing, buf_missing, buf_missing) : Exit Sub
+        If Not DoDir("") Then StopRun() : Exit Sub
 
         'Upload template
         LabelWrite("Uploading template files...")
@@ -114,8 +114,7 @@ Partial Public Class Form1
             If Not (FTPUploadDir(programPath & "\includes") And FTPUploadDir(templatePath & "\includes")) Then
                 Label1.ForeColor = Color.Red
                 LabelWrite("Can't upload files... Are you sure your internet connection is open?")
-                ftp.Disconnect()
-                buf_WordApp.Application.Quit(buf_missing, buf_missing, buf_missing)
+                StopRun()
                 Exit Sub
             End If
             ' Goes back to the site folder so the search folder below is created beside includes,
@@ -125,7 +124,7 @@ Partial Public Class Form1
 
         'Create sitemap
         If cbSitemap.Checked Then
-            If Not DoSitemap() Then ftp.Disconnect() : buf_WordApp.Application.Quit(buf_missing, buf_missing, buf_missing) : Exit Sub
+            If Not DoSitemap() Then StopRun() : Exit Sub
         End If
 
         'Create Search Engine
@@ -149,8 +148,7 @@ Partial Public Class Form1
                 If Not FTPUploadDir(IO.Path.GetTempPath.TrimEnd("\") & "\cyrenix\search") Then
                     Label1.ForeColor = Color.Red
                     LabelWrite("Can't upload files... Are you sure your internet connection is open?")
-                    ftp.Disconnect()
-                    buf_WordApp.Application.Quit(buf_missing, buf_missing, buf_missing)
+                    StopRun()
                     Exit Sub
                 End If
                 Call DoPHPFile(programPath & "\search\index.php", "\search\index.php")
@@ -202,6 +200,14 @@ Partial Public Class Form1
         ' The cache button is enabled only after a live run, the only kind that writes the caches.
         If Not test_mode Then butDeleteCache.Enabled = True
 
+    End Sub
+
+    ''' <summary>
+    ''' Ends a run that stops early: the FTP connection is closed and Word is quit.
+    ''' </summary>
+    Private Sub StopRun()
+        ftp.Disconnect()
+        buf_WordApp.Application.Quit(buf_missing, buf_missing, buf_missing)
     End Sub
 
     Private Sub Form1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
